@@ -9,8 +9,8 @@ Partial Public Class frmPermisosAdministracion
 
     Dim ObtencionColores As ColorearNet
     ''' <summary>
-    ''' objConn must be assigned before any click handler runs, because every handler writes through
-    ''' its GrabacionBD. Each returned Integer is only kept in a local.
+    ''' The click handlers write through conexion, which Load builds; objConn names the same
+    ''' connection. Each returned Integer is only kept in a local.
     ''' </summary>
     Dim objConn As ConexionNet
 
@@ -20,14 +20,14 @@ Partial Public Class frmPermisosAdministracion
     Private Sub btnCierreCiegoParcial_Click()
         If btnCierreCiegoParcial.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
         Else
             ' In this branch partial blind closing also writes vuelve_a_seleccion, switches
             ' btnCierrecaja off and writes CierreAperturaSesiones.
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
-            Dim resultado_vuelve_a_selecccion As Integer = objConn.GrabacionBD(enumPermisos.vuelve_a_seleccion.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
+            Dim resultado_vuelve_a_selecccion As Integer = conexion.GrabacionBD(enumPermisos.vuelve_a_seleccion.ToString())
             btnCierrecaja.Valor = False
-            Dim desactivarSesionApertura As Integer = objConn.GrabacionBD(enumPermisos.CierreAperturaSesiones.ToString())
+            Dim desactivarSesionApertura As Integer = conexion.GrabacionBD(enumPermisos.CierreAperturaSesiones.ToString())
         End If
     End Sub
 
@@ -38,33 +38,33 @@ Partial Public Class frmPermisosAdministracion
     Private Sub btnPrecioSalon_Click()
         If btnPrecioSalon.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado_precioSalon As Integer = objConn.GrabacionBD(enumPermisos.precio_salon.ToString())
+            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
         Else
             ' The price sources are kept exclusive. Here the terminal and sale-type options are
             ' cleared both on screen and in the database.
-            Dim resultado_precioSalon As Integer = objConn.GrabacionBD(enumPermisos.precio_salon.ToString())
-            Dim resultado_precioTerminal As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
+            Dim resultado_precioTerminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
             btnPrecioterminal.Valor = False
 
-            Dim resultado_botonPrecio As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
             btnPrecioTipoVenta.Valor = False
-            Dim resultado_botonPrecio2 As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            Dim resultado_botonPrecio2 As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         End If
     End Sub
 
     Private Sub btnPrecioterminal_Click()
         If btnPrecioterminal.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado_precioterminal As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
         Else
             ' Same exclusivity for the terminal price. The dining-room and sale-type options are
             ' cleared and saved.
-            Dim resultado_precioterminal As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal.ToString())
-            Dim resultado_precioSalon As Integer = objConn.GrabacionBD(enumPermisos.precio_salon_restaurante.ToString())
+            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon_restaurante.ToString())
             btnPrecioSalon.Valor = False
-            Dim resultado_precioSalon2 As Integer = objConn.GrabacionBD(enumPermisos.precio_salon.ToString())
+            Dim resultado_precioSalon2 As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
             btnPrecioTipoVenta.Valor = False
-            Dim resultado_botonPrecio As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         End If
     End Sub
 
@@ -78,11 +78,11 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnPedirClavePrecio_Click()
         If btnPedirClavePrecio.Valor = False Then
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
         Else
             ' Besides the flag itself, this branch also writes clavePrecio.
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
-            Dim resultado_precio As Integer = objConn.GrabacionBD(enumPermisos.clavePrecio.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
+            Dim resultado_precio As Integer = conexion.GrabacionBD(enumPermisos.clavePrecio.ToString())
         End If
     End Sub
 
@@ -92,11 +92,11 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnEmpleadosEnviarCocina_Click()
         If btnEmpleadosEnviarCocina.Valor = False Then
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
         Else
             ' This branch also writes the EmpleadosRestEnviarCocina setting.
-            Dim resultado As Integer = objConn.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
-            Dim resultadoRest As Integer = objConn.GrabacionBD(enumPermisos.EmpleadosRestEnviarCocina.ToString())
+            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
+            Dim resultadoRest As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosRestEnviarCocina.ToString())
         End If
     End Sub
 
@@ -108,20 +108,20 @@ Partial Public Class frmPermisosAdministracion
         txtHelp.Text = enumPermisos.helpDespuesImprimir.ToString()
     End Sub
 
-    Private Sub btnCocina1_Click(sender As Object, e As EventArgs) Handles btnCocina1.Click, btnCocina2.Click
+    Private Sub btnCocina1_Click(sender As Object, e As EventArgs) Handles btnCocina1.Click, btnCocina2.Click, btnCocina3.Click
         '(3) BOTONES DE COCINA
-        btnCocina1.BackColor = ObtencionColores.ObtenercolorFondoBoton
-        btnCocina2.BackColor = ObtencionColores.ObtenercolorFondoBoton
-        btnCocina3.BackColor = ObtencionColores.ObtenercolorFondoBoton
+        btnCocina1.BackColor = objColorear.ObtenercolorFondoBoton
+        btnCocina2.BackColor = objColorear.ObtenercolorFondoBoton
+        btnCocina3.BackColor = objColorear.ObtenercolorFondoBoton
         ' sender is typed Object, so BackColor and Text are late-bound here. This line must come
         ' after the three resets or the highlight would be overwritten.
-        sender.BackColor = ObtencionColores.ObtenerColor_Foco
+        sender.BackColor = objColorear.ObtenerColor_Foco
 
         'GRABAMOS EN LA BD EL CAMBIO
-        Dim resultado_mostradoCocina As Integer = objConn.GrabacionBD(enumPermisos.display_cocina_limite.ToString())
+        Dim resultado_mostradoCocina As Integer = conexion.GrabacionBD(enumPermisos.display_cocina_limite.ToString())
         ' The clicked button's Text goes between valor_cocina and valor_cocina_fin. A button
         ' reading 2 sends valor_cocina, then "2", then valor_cocina_fin, as one string.
-        Dim resultado_valor_cocina As Integer = objConn.GrabacionBD(enumPermisos.valor_cocina.ToString() & sender.Text & enumPermisos.valor_cocina_fin.ToString())
+        Dim resultado_valor_cocina As Integer = conexion.GrabacionBD(enumPermisos.valor_cocina.ToString() & sender.Text & enumPermisos.valor_cocina_fin.ToString())
     End Sub
 
     Private Sub btnCocina1_MouseMove(sender As Object, e As MouseEventArgs) Handles btnCocina2.MouseMove, btnCocina1.MouseMove, Label13.MouseMove
@@ -130,27 +130,27 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnDespuesImprimir_Click()
         If btnDespuesImprimir.Valor = False Then
-            Dim resultado5 As Integer = objConn.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
+            Dim resultado5 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
         Else
             ' This branch also writes Despues_Tienda next to Despues_Imprimir.
-            Dim resultado6 As Integer = objConn.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
-            Dim resultado7 As Integer = objConn.GrabacionBD(enumPermisos.Despues_Tienda.ToString())
+            Dim resultado6 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
+            Dim resultado7 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Tienda.ToString())
         End If
 
     End Sub
 
     Private Sub btnPrecioTipoVenta_Click()
         If btnPrecioTipoVenta.Valor = False Then
-            Dim resultado_botonPrecio As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         Else
             ' The sale-type price also writes PrecioAntesDeCobrar and clears the dining-room and
             ' terminal options.
-            Dim resultado1_precioSalon As Integer = objConn.GrabacionBD(enumPermisos.precio_salon.ToString())
+            Dim resultado1_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
             btnPrecioSalon.Valor = False
-            Dim resultado_botonPrecio As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
-            Dim resultado_botonPrecio2 As Integer = objConn.GrabacionBD(enumPermisos.PrecioAntesDeCobrar.ToString())
+            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            Dim resultado_botonPrecio2 As Integer = conexion.GrabacionBD(enumPermisos.PrecioAntesDeCobrar.ToString())
             btnPrecioterminal.Valor = False
-            Dim resultado_precioterminal As Integer = objConn.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
         End If
     End Sub
 

@@ -255,10 +255,10 @@ Partial Public Class frmPermisosAdministracion
     ''' WHERE, so every row of Tickets is touched.
     ''' </summary>
     Private Sub tabcontext_MouseEnter(sender As Object, e As EventArgs)
-        btnTicket1.BackColor = Colores.ObtenercolorFondoBoton
-        btnTicket2.BackColor = Colores.ObtenercolorFondoBoton
-        btnTicket3.BackColor = Colores.ObtenercolorFondoBoton
-        sender.BackColor = Colores.ObtenerColor_Foco
+        btnTicket1.BackColor = objColorear.ObtenercolorFondoBoton
+        btnTicket2.BackColor = objColorear.ObtenercolorFondoBoton
+        btnTicket3.BackColor = objColorear.ObtenercolorFondoBoton
+        sender.BackColor = objColorear.ObtenerColor_Foco
 
         dm.GrabacionBD("UPDATE Tickets set Habitual=0 ")
         Dim resul As Integer = dm.GrabacionBD("UPDATE Tickets set Habitual= " & sender.Text & " ")
@@ -268,10 +268,10 @@ Partial Public Class frmPermisosAdministracion
     ''' Same pattern as the ticket buttons, applied to PreTickets.
     ''' </summary>
     Private Sub tabpre_MouseEnter(sender As Object, e As EventArgs)
-        btnPreticket1.BackColor = Colores.ObtenercolorFondoBoton
-        btnPreticket2.BackColor = Colores.ObtenercolorFondoBoton
-        btnPreticket3.BackColor = Colores.ObtenercolorFondoBoton
-        sender.BackColor = Colores.ObtenerColor_Foco
+        btnPreticket1.BackColor = objColorear.ObtenercolorFondoBoton
+        btnPreticket2.BackColor = objColorear.ObtenercolorFondoBoton
+        btnPreticket3.BackColor = objColorear.ObtenercolorFondoBoton
+        sender.BackColor = objColorear.ObtenerColor_Foco
         dm.GrabacionBD("UPDATE PreTickets set Habitual=0 ")
         dm.GrabacionBD("UPDATE PreTickets set Habitual= " & sender.Text & " ")
     End Sub

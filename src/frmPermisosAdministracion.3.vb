@@ -14,13 +14,13 @@ Partial Public Class frmPermisosAdministracion
         Dim secuencia As Integer
         If btnActivarReservas.Valor = False Then
             MsgBox("Se dará de baja la License Key para las reservas")
-            objCnjCnx.GrabacionBD("UPDATE DirectorPtoVenta SET Estado = '" & strCta & strDir & "'")
+            conexion.GrabacionBD("UPDATE DirectorPtoVenta SET Estado = '" & strCta & strDir & "'")
         Else
             Dim var_activarReservas As Integer
-            secuencia = objCnjCnx.GrabacionBD("UPDATE DirectorPtoVenta SET Estado = '" & strCta & strDir & "'")
+            secuencia = conexion.GrabacionBD("UPDATE DirectorPtoVenta SET Estado = '" & strCta & strDir & "'")
             ' Enabling reservations sets this CTSL row to 1, while enabling the viewer sets the
             ' same row to 0.
-            var_activarReservas = objCnjCnx.GrabacionBD("UPDATE CTSL SET Valor = 1 WHERE CTSL.PtoVenta = '" & strCta & strDir & "'")
+            var_activarReservas = conexion.GrabacionBD("UPDATE CTSL SET Valor = 1 WHERE CTSL.PtoVenta = '" & strCta & strDir & "'")
 
         End If
 
@@ -68,7 +68,7 @@ Partial Public Class frmPermisosAdministracion
                 End Try
             End If
 
-            objCnjCnx.GrabacionBD("UPDATE DirectorPtoVenta SET EstadoVisor = '" & strCta & strDir & "'")
+            conexion.GrabacionBD("UPDATE DirectorPtoVenta SET EstadoVisor = '" & strCta & strDir & "'")
 
 
             Dim dis As String
@@ -84,8 +84,8 @@ Partial Public Class frmPermisosAdministracion
 
             If result = MsgBoxResult.Yes Then
                 Dim secuencia As Integer
-                secuencia = objCnjCnx.GrabacionBD("UPDATE DirectorPtoVenta SET EstadoVisor = '" & strCta & strDir & "'")
-                objCnjCnx.GrabacionBD("UPDATE CTSL SET Valor = 0 WHERE CTSL.PtoVenta = '" & strCta & strDir & "'")
+                secuencia = conexion.GrabacionBD("UPDATE DirectorPtoVenta SET EstadoVisor = '" & strCta & strDir & "'")
+                conexion.GrabacionBD("UPDATE CTSL SET Valor = 0 WHERE CTSL.PtoVenta = '" & strCta & strDir & "'")
 
                 Dim strAPP As String = System.Windows.Forms.Application.StartupPath & "\" & strRuta
                 ' The copy happens only if the program exists beside the executable. The database

@@ -7,7 +7,7 @@ Partial Public Class frmPermisosAdministracion
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Every click handler writes through oCnn, so it has to be open before the buttons are used.
+    ''' The click handlers write through conexion, which Load builds; oCnn names the same connection.
     ''' </summary>
     Dim oCnn As UtilidadesNet.ConexionNet
 
@@ -193,12 +193,12 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub btnCierreTotalizado_Click()
         If btnCierreTotalizado.Valor = False Then
-            oCnn.GrabacionBD("Delete from Configuracion where claveConfiguracion=42002")
+            conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42002")
         Else
             ' Deleting before inserting keeps at most one 42002 row when the option is switched on
             ' again.
-            oCnn.GrabacionBD("Delete from Configuracion where claveConfiguracion=42002")
-            oCnn.GrabacionBD("INSERT INTO Configuracion VALUES (42002) ")
+            conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42002")
+            conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42002) ")
         End If
 
     End Sub
@@ -208,11 +208,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub BtnCortePrograma_Click()
         If BtnCortePrograma.Valor = False Then
-            Dim miResultado1 As Integer = oCnn.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
+            Dim miResultado1 As Integer = conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
             ReactivarCorte()
         Else
-            Dim miResultado2 As Integer = oCnn.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
-            Dim miResultado3 As Integer = oCnn.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
+            Dim miResultado2 As Integer = conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
+            Dim miResultado3 As Integer = conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
             SacarCorte()
         End If
     End Sub
@@ -222,9 +222,9 @@ Partial Public Class frmPermisosAdministracion
     ''' is set back to off, so the switch does not show on while the database holds no key.
     ''' </summary>
     Private Sub SacarCorte()
-        Dim R As System.Data.DataTableReader = oCnn.ConsultaBD_DataTableReader("Select * from Configuracion where claveConfiguracion=42000")
+        Dim R As System.Data.DataTableReader = conexion.ConsultaBD_DataTableReader("Select * from Configuracion where claveConfiguracion=42000")
         If R.Read Then
-            Dim miresultado2 As Integer = oCnn.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
+            Dim miresultado2 As Integer = conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
         Else
             Dim resultado As MsgBoxResult = MsgBox(42156, MsgBoxStyle.Information, 42230)
             BtnCortePrograma.Valor = False
@@ -235,7 +235,7 @@ Partial Public Class frmPermisosAdministracion
     ''' Removes every TblInformes row with this concept, with no date or other filter.
     ''' </summary>
     Private Sub ReactivarCorte()
-        Dim miresultado2 As Integer = oCnn.GrabacionBD("Delete from TblInformes where Concepto='Cierre programado'")
+        Dim miresultado2 As Integer = conexion.GrabacionBD("Delete from TblInformes where Concepto='Cierre programado'")
     End Sub
 
     Private Sub btnNotiferia_MouseEnter(sender As Object, e As MouseEventArgs)

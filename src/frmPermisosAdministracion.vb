@@ -377,7 +377,7 @@ Partial Public Class frmPermisosAdministracion
             If Not IsDBNull(tabla("activado")) Then
                 If tabla("activado") = "SI" Then
                     btnPedirEmpleadoInactividad.Valor = True
-                    TrackBarMinutos.Value = IIf(IsDBNull(tabla("activado")) = True, 1, tabla("activado")) * 20
+                    TrackBarMinutos.Value = IIf(IsDBNull(tabla("opcional")) = True, 1, tabla("opcional"))
                 End If
             End If
         End If
