@@ -202,15 +202,15 @@ Partial Public Class frmPermisosCaja
 
         If BtnCortePrograma.Valor = False Then
 
-            Dim actualizar As Integer = conexion.GrabacionBD("")
+            Dim actualizar As Integer = conexionBD.GrabacionBD("")
             Call IniciarSalidaCorreoString()
 
         Else
 
             ' Both writes happen before IniciarCorreoString looks for a message. If it finds none
             ' and turns the toggle back off, these writes are left in place.
-            Dim noactualizar As Integer = conexion.GrabacionBD("")
-            Dim hacerExcepto As Integer = conexion.GrabacionBD("")
+            Dim noactualizar As Integer = conexionBD.GrabacionBD("")
+            Dim hacerExcepto As Integer = conexionBD.GrabacionBD("")
             Call IniciarCorreoString()
         End If
     End Sub
@@ -221,11 +221,11 @@ Partial Public Class frmPermisosCaja
     ''' message to send.
     ''' </summary>
     Private Sub IniciarCorreoString()
-        Dim infoMsgString As DataTableReader = conexion.ConsultaBD_DataTableReader("")
+        Dim infoMsgString As DataTableReader = conexionBD.ConsultaBD_DataTableReader("")
 
         ' Read advances to the first row. Only that one row is read before the write below.
         If infoMsgString.Read = True Then
-            Dim seteoMSG As Integer = conexion.GrabacionBD("")
+            Dim seteoMSG As Integer = conexionBD.GrabacionBD("")
         Else
             Dim result As MsgBoxResult = MsgBox("", MsgBoxStyle.Information, "")
             BtnCortePrograma.Valor = False
@@ -239,7 +239,7 @@ Partial Public Class frmPermisosCaja
     ''' off.
     ''' </summary>
     Private Sub IniciarSalidaCorreoString()
-        Dim clearmsg As Integer = conexion.GrabacionBD("")
+        Dim clearmsg As Integer = conexionBD.GrabacionBD("")
     End Sub
 
     Private Sub btnON_MouseEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -11,7 +11,7 @@ Partial Public Class frmPermisosCaja
     Private Sub TraducirFormulario()
         ' The "root" user keeps the untranslated labels; any other user needs cn set first,
         ' because the translation reads from it.
-        If nombreUsuario <> "root" Then
+        If strUsuario <> "root" Then
             traduccion = New UtilidadesNet.IdiomasNet
             traduccion.TraducirFormulario(cn, Me)
         End If
