@@ -90,7 +90,7 @@ Partial Public Class frmPermisosAdministracion
 
         Name = "frmPermisosAdministracion"
         Text = "Permisos de administración"
-        ClientSize = New Size(1010, 520)
+        ClientSize = New Size(1010, 560)
         Controls.AddRange({Panel2, txtHelp, Panel3})
 
         AddHandler Load, AddressOf frmPermisosAdministracion_Load
