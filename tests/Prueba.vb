@@ -99,6 +99,22 @@ Public MustInherit Class Prueba
         Esperar(Function() respuestas.Count = 0)
     End Sub
 
+    ''' <summary>
+    ''' Shows a screen past a wrong password, then the right one; tells whether its options and help
+    ''' stayed hidden while the director's dialog was open.
+    ''' </summary>
+    Protected Function MostrarTrasClaveErrada(pantalla As Form, opciones As Control, ayuda As Control) As Boolean
+        Dim ocultas As Boolean
+        Responder(Function(f) If(TypeOf f Is frmPwdDirector, Sub()
+                                                                 ocultas = Not opciones.Visible AndAlso Not ayuda.Visible
+                                                                 ConClave("otra")(f)()
+                                                             End Sub, Nothing),
+                  ConClave(Clave))
+        pantalla.Show()
+        Esperar(Function() opciones.Visible AndAlso ayuda.Visible)
+        Return ocultas
+    End Function
+
     ''' <summary>The administration screen as Inicio opens it, past its director password.</summary>
     Protected Function AbrirAdministracion() As frmPermisosAdministracion
         Dim pantalla = NuevaAdministracion()
@@ -135,5 +151,6 @@ Public MustInherit Class Prueba
         For Each f In Application.OpenForms.Cast(Of Form).ToList()
             f.Dispose()
         Next
+        Assert.Empty(respuestas)
     End Sub
 End Class

@@ -14,15 +14,7 @@ Public Class PruebasAdministracion
                   UPDATE permisos SET activado = '3' WHERE tipoPermiso = 'ADMINISTRACION_USA_IMPRESION_COCINA'")
         msId_Grupo_Empleados = "ADMINISTRACION_PRECIO_CON_IVA"
         Dim pantalla = NuevaAdministracion()
-        Dim ocultas As Boolean
-        Responder(Function(f) If(TypeOf f Is frmPwdDirector, Sub()
-                                                                 ocultas = Not pantalla.Panel2.Visible AndAlso Not pantalla.txtHelp.Visible
-                                                                 ConClave("otra")(f)()
-                                                             End Sub, Nothing),
-                  ConClave(Clave))
-        pantalla.Show()
-        Esperar(Function() pantalla.Panel2.Visible AndAlso pantalla.txtHelp.Visible)
-        Assert.True(ocultas)
+        Assert.True(MostrarTrasClaveErrada(pantalla, pantalla.Panel2, pantalla.txtHelp))
 
         Assert.True(pantalla.btnCierrecaja.Valor)
         Assert.False(pantalla.btnCierreCiegoParcial.Valor)

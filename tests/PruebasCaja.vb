@@ -14,15 +14,7 @@ Public Class PruebasCaja
                   INSERT INTO propiedades_control VALUES ('Num_Pedido_Tactil_Off', 'No', 30);
                   INSERT INTO Traducciones_Formularios VALUES ('frmPermisosCaja', 'btnAceptar', 'Aceptar salones')")
         Dim pantalla = New frmPermisosCaja(Nothing, "EMP", "admin", Clave, "38")
-        Dim ocultas As Boolean
-        Responder(Function(f) If(TypeOf f Is frmPwdDirector, Sub()
-                                                                 ocultas = Not pantalla.Panel2.Visible AndAlso Not pantalla.txtHelp.Visible
-                                                                 ConClave("otra")(f)()
-                                                             End Sub, Nothing),
-                  ConClave(Clave))
-        pantalla.Show()
-        Esperar(Function() pantalla.Panel2.Visible AndAlso pantalla.txtHelp.Visible)
-        Assert.True(ocultas)
+        Assert.True(MostrarTrasClaveErrada(pantalla, pantalla.Panel2, pantalla.txtHelp))
 
         Assert.Equal("Aceptar salones", pantalla.btnAceptar.Text)
         Assert.True(pantalla.bt_utilizarsalones.Valor)
