@@ -34,15 +34,19 @@ Public MustInherit Class Prueba
         End Using
     End Sub
 
-    Protected Shared Function Valor(sql As String) As Object
+    ''' <summary>The first value of a query whose values go in as parameters @p0, @p1 and so on.</summary>
+    Protected Shared Function Valor(sql As String, ParamArray valores() As Object) As Object
         Using cn As New SqliteConnection("Data Source=" & Path.Combine(Carpeta, "permisos-tests.db")), cmd As New SqliteCommand(sql, cn)
+            For i = 0 To valores.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, valores(i))
+            Next
             cn.Open()
             Return cmd.ExecuteScalar()
         End Using
     End Function
 
     Protected Shared Function Parametro(nombre As String) As Long
-        Return Valor("SELECT Valor FROM Parametros_Configuracion WHERE Parametro = '" & nombre & "'")
+        Return Valor("SELECT Valor FROM Parametros_Configuracion WHERE Parametro = @p0", nombre)
     End Function
 
     ''' <summary>Queues answers for the next modal windows, each given to the first window it fits.</summary>
