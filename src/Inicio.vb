@@ -14,7 +14,6 @@ Module Inicio
         gUsuario_Logeado = ajustes("gUsuario_Logeado")
         usuario = ajustes("usuario")
         PwdPermisoCodigo = ajustes("PwdPermisoCodigo")
-        M_Licencia = ajustes("M_Licencia")
         Usuario_Permiso_Codigo = ajustes("Usuario_Permiso_Codigo")
         msHost = ajustes("msHost")
         msCatalog = ajustes("msCatalog")

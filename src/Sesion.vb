@@ -8,6 +8,7 @@ Public Module Sesion
     Public gUsuario_Logeado As String
     Public usuario As String
     Public PwdPermisoCodigo As String
+    ''' <summary>The suite's licence code: not in this program, and no setting gives it.</summary>
     Public M_Licencia As String
     Public Usuario_Permiso_Codigo As String
     Public msHost As String

@@ -1,6 +1,7 @@
 ''' <summary>
 ''' The director's password dialog. It opens over the caller's area and returns OK only when the
-''' typed password equals the fourth value it was given; a wrong one may be typed again, and
+''' typed password equals the fourth value it was given, and never when that value is empty (the
+''' suite's licence code, M_Licencia, is not in this program); a wrong one may be typed again, and
 ''' Cancelar returns Cancel. The first three values say where the caller stands and are not used.
 ''' </summary>
 Public Class frmPwdDirector
@@ -25,7 +26,7 @@ Public Class frmPwdDirector
     End Sub
 
     Private Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
-        If txtPassword.Text = clave Then
+        If clave <> "" AndAlso txtPassword.Text = clave Then
             DialogResult = DialogResult.OK
         Else
             lblMensaje.Text = "Contraseña incorrecta, inténtelo de nuevo"

@@ -21,7 +21,7 @@ Public MustInherit Class Prueba
         Ejecutar(File.ReadAllText(Path.Combine(Carpeta, "Permisos.sql")))
         dm = New UtilidadesNet.ConexionNet(Nothing)
         gPc = "TPV1" : gUsuario_Logeado = "admin" : usuario = "admin"
-        PwdPermisoCodigo = "" : M_Licencia = "lic" : Usuario_Permiso_Codigo = ""
+        PwdPermisoCodigo = "" : M_Licencia = Nothing : Usuario_Permiso_Codigo = ""
         msHost = "localhost" : msCatalog = "1" : msLogin = "0" : msPwd = "pwd" : msId_Empleado = "7"
         msId_Grupo_Empleados = "ADMINISTRACION_PTELEFONICO_RESERVAS ADMINISTRACION_PRECIO_CON_IVA"
         reloj.Start()

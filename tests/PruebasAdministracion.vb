@@ -253,14 +253,11 @@ Public Class PruebasAdministracion
         pantalla.btnDireccionpwd.PerformClick()
         Assert.Single(Application.OpenForms.OfType(Of Configuracion.frm_CambioPWDireccion))
 
-        Responder(ConClave(M_Licencia))
-        pantalla.btnPedirPwdCajetinFormula.PerformClick()
-        Respondido()
-        Assert.Single(Application.OpenForms.OfType(Of PermisosUsuarios.frmPrincipal))
-
-        Responder(Pulsar("Cancelar"))
+        ' Without the suite's licence code no password opens the users' permissions screen.
+        Responder(ConClave(""), Pulsar("Cancelar"))
         pantalla.btnPedirPwdCajetinFormula.PerformClick()
         Esperar(Function() pantalla.IsDisposed)
+        Assert.Empty(Application.OpenForms.OfType(Of PermisosUsuarios.frmPrincipal))
     End Sub
 
     <Fact>
