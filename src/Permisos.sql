@@ -1,5 +1,6 @@
--- The tables and columns that the two screens' SQL names, in SQLite, and the rows that their
--- UPDATE statements change. README: sqlite3 src/bin/Debug/net48/permisos.db < src/Permisos.sql
+-- The tables and columns that the administration screen's SQL names, in SQLite, and the rows that
+-- its UPDATE statements change; the cash register's own database is Caja.sql.
+-- README: sqlite3 src/bin/Debug/net48/permisos.db < src/Permisos.sql
 
 -- frmPermisosAdministracion
 CREATE TABLE permisosEmpleados (tipoPermiso TEXT, activado TEXT, opcional TEXT);
@@ -9,24 +10,10 @@ CREATE TABLE Pwd_UsuarioEntrarSalir (Entrar INTEGER);
 CREATE TABLE Correos_Servicio_Config (Gratis INTEGER, FechaFin TEXT, NoBorrar INTEGER);
 CREATE TABLE DirectorPtoVenta (Estado TEXT, EstadoVisor TEXT);
 CREATE TABLE CTSL (PtoVenta TEXT, Valor INTEGER);
--- frmPermisosCaja's "update configuracion set num_modo_permisos_caja" names this table too, with
--- another column; "INSERT INTO Configuracion VALUES (42002)" needs it to have this one alone.
 CREATE TABLE Configuracion (claveConfiguracion INTEGER);
 CREATE TABLE TblInformes (Concepto TEXT);
 CREATE TABLE Tickets (Habitual INTEGER);
 CREATE TABLE PreTickets (Habitual INTEGER);
-
--- frmPermisosCaja, with the table names of Configuracion.CapaNegocio
-CREATE TABLE DutyP (id_empleado INTEGER, estado_salon INTEGER);
-CREATE TABLE empresa_calculado (estado_salon INTEGER);
-CREATE TABLE onoff_funciones_empresa_calculado (id_control TEXT, id_empleado INTEGER, estado_salon INTEGER, valor TEXT);
-CREATE TABLE pwd_empleados_entrar (bt_activado INTEGER);
-CREATE TABLE confirmar_reserva (bt_activado INTEGER);
-CREATE TABLE corte_programa (bt_activado INTEGER);
-CREATE TABLE confirmacion_reserva_correo (bt_activado INTEGER);
-CREATE TABLE temp_onoff_comensales_calculado (bt_activado INTEGER);
-CREATE TABLE temp_onoff_ventas_sinstock (bt_activado INTEGER);
-CREATE TABLE propiedades_control (id_propiedad_control TEXT, valor TEXT, id_control INTEGER);
 
 -- The numbered texts (Configuracion.Idioma) and the screens' translated texts (UtilidadesNet.IdiomasNet)
 CREATE TABLE Traducciones (numero INTEGER, texto TEXT);

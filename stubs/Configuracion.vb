@@ -1,12 +1,12 @@
 ' Stand-in for Configuracion, the suite's settings library, which is not in this repository: the
 ' numbered texts, a plain window in place of the management-password screen, and the table and
-' property names of CapaNegocio, matching src/Permisos.sql.
+' property names of CapaNegocio, matching src/Caja.sql.
 Namespace Configuracion
 
     Public Class Idioma
         ''' <summary>The text numbered n in Traducciones, or an empty string where there is none.</summary>
         Public Shared Function Traduccion_Idioma(n As Integer) As String
-            Dim texto = New UtilidadesNet.ConexionNet(Nothing).Consulta("SELECT texto FROM Traducciones WHERE numero = @p0", n)
+            Dim texto = New UtilidadesNet.ConexionNet("Permisos").Consulta("SELECT texto FROM Traducciones WHERE numero = @p0", n)
             Return If(texto.Read(), CStr(texto("texto")), "")
         End Function
     End Class

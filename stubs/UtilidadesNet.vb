@@ -1,7 +1,8 @@
 ' Stand-in for UtilidadesNet, the suite's utility library, which is not in this repository: only
 ' the members that the screens call. Mono has no OleDb, so ConexionNet ignores the OleDbConnection
 ' it is handed and opens, through Mono.Data.Sqlite, the SQLite file named by the "Permisos"
-' connection string of the program's .config file.
+' connection string of the program's .config file. cls_Utilidades, the cash register's own local
+' database, opens the one named by the "Caja" connection string.
 Imports System.Configuration
 Imports System.Data.OleDb
 Imports System.Text.RegularExpressions
@@ -13,7 +14,12 @@ Namespace UtilidadesNet
         Private ReadOnly cadena As String
 
         Public Sub New(cn As OleDbConnection)
-            cadena = ConfigurationManager.ConnectionStrings("Permisos").ConnectionString
+            Me.New("Permisos")
+        End Sub
+
+        ''' <summary>The SQLite file named by that connection string of the .config file.</summary>
+        Friend Sub New(nombre As String)
+            cadena = ConfigurationManager.ConnectionStrings(nombre).ConnectionString
         End Sub
 
         ''' <summary>The rows of a query; a query that fails gives an empty reader.</summary>
@@ -100,9 +106,9 @@ Namespace UtilidadesNet
         End Sub
     End Class
 
-    ''' <summary>The suite's shared connection and colours, for the screens that import it.</summary>
+    ''' <summary>The cash register's own database and the suite's colours, for the screens that import it.</summary>
     Public Module cls_Utilidades
-        Private ReadOnly conexion As New ConexionNet(Nothing)
+        Private ReadOnly conexion As New ConexionNet("Caja")
         Private ReadOnly colores As New ColorearNet
 
         Public Function ConsultaBD_DataTableReader(sql As String) As DataTableReader

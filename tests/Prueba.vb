@@ -5,8 +5,9 @@ Imports Permisos
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' What every test shares: a database made afresh from src/Permisos.sql, the session values as
-''' Inicio fills them, and answers, in order, for the modal windows that the screens open.
+''' What every test shares: both databases made afresh from src/Permisos.sql and src/Caja.sql, the
+''' session values as Inicio fills them, and answers, in order, for the modal windows that the
+''' screens open.
 ''' </summary>
 Public MustInherit Class Prueba
     Implements IDisposable
@@ -17,8 +18,14 @@ Public MustInherit Class Prueba
     Private WithEvents reloj As New Timer With {.Interval = 30}
 
     Protected Sub New()
-        File.Delete(Path.Combine(Carpeta, "permisos-tests.db"))
-        Ejecutar(File.ReadAllText(Path.Combine(Carpeta, "Permisos.sql")))
+        For Each base In {"Permisos", "Caja"}
+            File.Delete(Path.Combine(Carpeta, base.ToLower() & "-tests.db"))
+            Using cn As New SqliteConnection("Data Source=" & Path.Combine(Carpeta, base.ToLower() & "-tests.db")),
+                  cmd As New SqliteCommand(File.ReadAllText(Path.Combine(Carpeta, base & ".sql")), cn)
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
         dm = New UtilidadesNet.ConexionNet(Nothing)
         gPc = "TPV1" : gUsuario_Logeado = "admin" : usuario = "admin"
         PwdPermisoCodigo = "" : M_Licencia = Nothing : Usuario_Permiso_Codigo = ""
@@ -27,20 +34,32 @@ Public MustInherit Class Prueba
         reloj.Start()
     End Sub
 
+    ''' <summary>
+    ''' The administration screen's database with the cash register's attached as caja: a table
+    ''' that only one of them holds needs no prefix.
+    ''' </summary>
+    Private Shared Function Bases() As SqliteConnection
+        Dim cn As New SqliteConnection("Data Source=" & Path.Combine(Carpeta, "permisos-tests.db"))
+        cn.Open()
+        Using cmd As New SqliteCommand("ATTACH DATABASE @p0 AS caja", cn)
+            cmd.Parameters.AddWithValue("@p0", Path.Combine(Carpeta, "caja-tests.db"))
+            cmd.ExecuteNonQuery()
+        End Using
+        Return cn
+    End Function
+
     Protected Shared Sub Ejecutar(sql As String)
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(Carpeta, "permisos-tests.db")), cmd As New SqliteCommand(sql, cn)
-            cn.Open()
+        Using cn = Bases(), cmd As New SqliteCommand(sql, cn)
             cmd.ExecuteNonQuery()
         End Using
     End Sub
 
     ''' <summary>The first value of a query whose values go in as parameters @p0, @p1 and so on.</summary>
     Protected Shared Function Valor(sql As String, ParamArray valores() As Object) As Object
-        Using cn As New SqliteConnection("Data Source=" & Path.Combine(Carpeta, "permisos-tests.db")), cmd As New SqliteCommand(sql, cn)
+        Using cn = Bases(), cmd As New SqliteCommand(sql, cn)
             For i = 0 To valores.Length - 1
                 cmd.Parameters.AddWithValue("@p" & i, valores(i))
             Next
-            cn.Open()
             Return cmd.ExecuteScalar()
         End Using
     End Function

@@ -81,9 +81,11 @@ Public Class PruebasCaja
         pantalla.btnTicket3.PerformClick()
         Assert.Equal(Foco, pantalla.btnTicket3.BackColor)
         Assert.NotEqual(Foco, pantalla.btnTicket1.BackColor)
+        Assert.Equal(3L, Valor("SELECT num_modo_permisos_caja FROM caja.configuracion"))
         pantalla.btnPreticket2.PerformClick()
         Assert.Equal(Foco, pantalla.btnPreticket2.BackColor)
         Assert.NotEqual(Foco, pantalla.btnPreticket1.BackColor)
+        Assert.Equal(2L, Valor("SELECT num_modo_permisos_caja FROM caja.configuracion"))
     End Sub
 
     <Fact>
