@@ -73,7 +73,7 @@ Partial Public Class frmPermisosAdministracion
     End Sub
 
     Private Sub btnPrecioSalon_MouseMove(sender As Object, e As MouseEventArgs)
-        txtHelp.Text = enumPermisos.helpPrecioTerminal.ToString()
+        txtHelp.Text = enumPermisos.helpPrecioSalon.ToString()
     End Sub
 
     Private Sub btnPedirClavePrecio_Click()

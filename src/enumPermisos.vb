@@ -24,7 +24,8 @@ Public Class enumPermisos
     Public Const valor_cocina_fin As String = " WHERE tipoPermiso = 'ADMINISTRACION_USA_IMPRESION_COCINA'"
 
     Public Const helpCierreCiegoParcial As String = "Permite hacer cierres parciales de caja sin mostrar al empleado los importes esperados."
-    Public Const helpPrecioTerminal As String = "Elige de dónde salen los precios de venta: del salón o del terminal en el que se vende."
+    Public Const helpPrecioSalon As String = "Los precios de venta salen del salón en el que se vende."
+    Public Const helpPrecioTerminal As String = "Los precios de venta salen del terminal en el que se vende."
     Public Const helpPrecioTipoVenta As String = "Los precios de venta dependen del tipo de venta."
     Public Const helpPedirClavePrecio As String = "Pide la clave de dirección para cambiar el precio de un artículo."
     Public Const helpEmpleadosEnviarCocina As String = "Permite a los empleados enviar los pedidos a cocina e imprimir la precuenta."

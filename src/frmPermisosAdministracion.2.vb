@@ -25,6 +25,7 @@ Partial Public Class frmPermisosAdministracion
                 valido = False
             End If
         End If
+        If valido = False Then Exit Sub
 
         valor = 0
         cad = "" & gPc & gUsuario_Logeado & ""
@@ -403,12 +404,12 @@ Partial Public Class frmPermisosAdministracion
         If btnActivarPTelefonico.Valor = False Then
             Dim respuesta As MsgBoxResult = MsgBox(Configuracion.Idioma.Traduccion_Idioma(20939))
 
-            Dim RESUL = dm.GrabacionBD("UPDATE Paraemtros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
+            Dim RESUL = dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
 
         Else
-            Dim RESUL = dm.GrabacionBD("UPDATE Paraemtros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
+            Dim RESUL = dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
 
-            dm.GrabacionBD("UPDATE parametros_Configuracion SET valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
+            dm.GrabacionBD("UPDATE parametros_Configuracion SET valor= 1 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
         End If
 
     End Sub

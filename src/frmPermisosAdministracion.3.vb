@@ -119,6 +119,7 @@ Partial Public Class frmPermisosAdministracion
         Dim result As Boolean = True
         Try
             Dim fs As FileStream = File.Create(nombre)
+            fs.Close()
         Catch ex As Exception
             result = False
         End Try

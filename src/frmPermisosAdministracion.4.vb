@@ -20,26 +20,24 @@ Partial Public Class frmPermisosAdministracion
         If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces.exe") Then                                                    '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2a2.exe", Application.StartupPath & "\ProgramaInterfaces.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2a2.exe")
 
                 End If
             Else
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_2a2.exe")
-                IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_2a2.exe")
+                IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces.exe")
             End If
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_3.exe") Then                          '' si existe el archivo entonces 
             ' The same steps repeat for every later version N. With an a2 copy and L5_4_2 present,
-            ' N is restored from a2. Without an a2 copy, N is saved as a2 and version N-1 is put
-            ' in its place.
+            ' N is restored from a2. Without an a2 copy, N is saved as a2 and L5_4_2 is put in
+            ' its place.
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_3a2.exe") Then         '' si existe el archivo entonces 
                 ' If the a2 copy exists but L5_4_2 does not, no file changes, yet version N is
                 ' still started below.
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     ' N has to be deleted before the copy, because File.Copy without the overwrite
                     ' flag throws IOException when the target already exists.
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_3.exe")
@@ -65,7 +63,6 @@ Partial Public Class frmPermisosAdministracion
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_4a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_4a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_4a2.exe")
@@ -74,14 +71,13 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_4a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_3.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe", AppWinStyle.MinimizedFocus)
 
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_5a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_5a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_5a2.exe")
@@ -90,13 +86,12 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_5a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_6a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_6a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_6a2.exe")
@@ -105,13 +100,12 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_6a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_7a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_7a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_7a2.exe")
@@ -120,13 +114,12 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_7a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_8a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_8a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_8a2.exe")
@@ -135,13 +128,12 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_8a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_9a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_9a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_9a2.exe")
@@ -150,13 +142,12 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_9a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe")
             End If
             Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_10a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
-                    IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
                     IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_10a2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
                     IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_10a2.exe")
@@ -165,7 +156,7 @@ Partial Public Class frmPermisosAdministracion
             Else
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_10a2.exe")
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
-                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
+                IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
             End If
             Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe", AppWinStyle.MinimizedFocus)
         End If

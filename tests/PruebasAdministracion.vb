@@ -161,13 +161,14 @@ Public Class PruebasAdministracion
 
     <Fact>
     Public Sub Servicio_PropinasTelefonoCocinaPrecuentaYMesas()
-        Ejecutar("INSERT INTO Parametros_Configuracion VALUES ('Telefonico', 1, 'TPV1admin')")
+        Ejecutar("INSERT INTO Parametros_Configuracion VALUES ('Telefonico', 0, 'TPV1admin')")
         Dim pantalla = AbrirAdministracion()
         pantalla.btnActivarPTelefonico.PerformClick()
-        Assert.Equal(0L, Valor("SELECT Valor FROM Parametros_Configuracion WHERE Parametro = 'Telefonico'"))
+        Assert.Equal(1, Parametro("Telefonico"))
         Responder(Pulsar("OK"))
         pantalla.btnActivarPTelefonico.PerformClick()
         Respondido()
+        Assert.Equal(0, Parametro("Telefonico"))
 
         pantalla.btnEmpleadosEnviarCocina.PerformClick()
         Assert.Equal(1, Parametro("Empleados_Enviar_Cocina"))
@@ -280,22 +281,31 @@ Public Class PruebasAdministracion
 
         Dim archivo = Path.Combine(Path.GetTempPath(), "crearArchivo-pruebas")
         Assert.True(pantalla.crearArchivo(archivo))
-        Assert.True(File.Exists(archivo))
+        File.Open(archivo, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Assert.False(pantalla.crearArchivo(Path.Combine(archivo, "no", "existe")))
 
         Dim enlace = Function(nombre As String) Path.Combine(Application.StartupPath, "ProgramaInterfaces" & nombre & ".exe")
         File.WriteAllText(enlace(""), "actual")
-        File.WriteAllText(enlace("_L5"), "L5")
         File.WriteAllText(enlace("_L5_4_2"), "anterior")
         Try
             pantalla.CambiarEnlace()
-            Assert.Equal("L5", File.ReadAllText(enlace("_L5_4_2a2")))
-            Assert.Equal("anterior", File.ReadAllText(enlace("_L5")))
+            Assert.Equal("actual", File.ReadAllText(enlace("_L5_4_2a2")))
+            Assert.Equal("anterior", File.ReadAllText(enlace("")))
             pantalla.CambiarEnlace()
-            Assert.Equal("L5", File.ReadAllText(enlace("")))
+            Assert.Equal("actual", File.ReadAllText(enlace("")))
             Assert.False(File.Exists(enlace("_L5_4_2a2")))
+            pantalla.CambiarEnlace()
+            Assert.Equal("anterior", File.ReadAllText(enlace("")))
+
+            File.Delete(enlace(""))
+            File.Delete(enlace("_L5_4_2a2"))
+            File.WriteAllText(enlace("_L5_4_4"), "actual")
+            ' The swap is done before Shell, which starts no text file.
+            Assert.Throws(Of FileNotFoundException)(Sub() pantalla.CambiarEnlace())
+            Assert.Equal("actual", File.ReadAllText(enlace("_L5_4_4a2")))
+            Assert.Equal("anterior", File.ReadAllText(enlace("_L5_4_4")))
         Finally
-            For Each nombre In {"", "_L5", "_L5_4_2", "_L5_4_2a2"}
+            For Each nombre In {"", "_L5_4_2", "_L5_4_2a2", "_L5_4_4", "_L5_4_4a2"}
                 File.Delete(enlace(nombre))
             Next
         End Try
