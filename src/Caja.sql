@@ -13,6 +13,6 @@ CREATE TABLE confirmacion_reserva_correo (bt_activado INTEGER);
 CREATE TABLE temp_onoff_comensales_calculado (bt_activado INTEGER);
 CREATE TABLE temp_onoff_ventas_sinstock (bt_activado INTEGER);
 CREATE TABLE propiedades_control (id_propiedad_control TEXT, valor TEXT, id_control INTEGER);
-CREATE TABLE configuracion (num_modo_permisos_caja INTEGER);
+CREATE TABLE configuracion (num_modo_permisos_caja INTEGER, num_modo_preticket_caja INTEGER);
 
-INSERT INTO configuracion (num_modo_permisos_caja) VALUES (1);
+INSERT INTO configuracion (num_modo_permisos_caja, num_modo_preticket_caja) VALUES (1, 1);

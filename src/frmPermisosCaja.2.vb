@@ -12,7 +12,7 @@ Partial Public Class frmPermisosCaja
         Dim WHERE As String = "select num_modo_permisos_caja from configuracion"
 
         '/////////////////////////////////////////////////CARGA DEL SWITCH DE ESTADO DE SALONES
-        Dim dt As DataTableReader = ConsultaBD_DataTableReader("select * from " & cTabla_DutyP & " " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin & " and estado_salon = 1")
+        Dim dt As DataTableReader = ConsultaBD_DataTableReader("select * from " & cTabla_DutyP & " " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin)
 
         bt_utilizarsalones.Valor = True
         If dt.Read() Then
@@ -58,9 +58,9 @@ Partial Public Class frmPermisosCaja
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
         Dim num_modo_permisos_caja As Integer = 1
-        dt = ConsultaBD_DataTableReader("select * from " & cTabla_Empresa_Calculado)
+        dt = ConsultaBD_DataTableReader(WHERE)
         If dt.Read() = True Then
-            num_modo_permisos_caja = IIf(IsDBNull(dt("estado_salon")) = True, 1, dt("estado_salon"))
+            num_modo_permisos_caja = IIf(IsDBNull(dt("num_modo_permisos_caja")) = True, 1, dt("num_modo_permisos_caja"))
         End If
         dt.Close()
 
@@ -78,9 +78,9 @@ Partial Public Class frmPermisosCaja
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
         Dim numTiMo As Integer = 1
-        dt = ConsultaBD_DataTableReader("select * from " & cTabla_Empresa_Calculado)
+        dt = ConsultaBD_DataTableReader("select num_modo_preticket_caja from configuracion")
         If dt.Read() = True Then
-            numTiMo = IIf(IsDBNull(dt("estado_salon")) = True, 1, dt("estado_salon"))
+            numTiMo = IIf(IsDBNull(dt("num_modo_preticket_caja")) = True, 1, dt("num_modo_preticket_caja"))
         End If
         dt.Close()
 
@@ -221,7 +221,7 @@ Partial Public Class frmPermisosCaja
             End If
 
         Else
-            Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_Num_Pedido_Tactil_Off & "','S',30)")
+            Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_Num_Pedido_Tactil_Off & "','Si',30)")
             ''pongo la propiedad
             BtnOnOffNroPedido.Valor = True
         End If
@@ -283,7 +283,7 @@ Partial Public Class frmPermisosCaja
         Else
             Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones & "','N',56)")
             ''pongo la propiedad
-            BtnOnOffOrdenarPosicion.Valor = True
+            BtnOnOffOrdenarPosicion.Valor = False
         End If
 
         dt.Close()
@@ -305,7 +305,7 @@ Partial Public Class frmPermisosCaja
         Else
             Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones_nombre & "','N',57)")
             ''pongo la propiedad
-            BtnOnOffOrdenarNombre.Valor = True
+            BtnOnOffOrdenarNombre.Valor = False
         End If
 
         dt.Close()
@@ -346,7 +346,7 @@ Partial Public Class frmPermisosCaja
         Dim lsdt As DataTableReader
         lsPendiente = 0
 
-        lsCampos = "select * from " & cTabla_DutyP & " " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin & " and estado_salon = 1"
+        lsCampos = "select * from " & cTabla_DutyP & " " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin
 
         If bt_utilizarsalones.Valor = True Then
             lsPendiente = 1
@@ -356,8 +356,8 @@ Partial Public Class frmPermisosCaja
 
         lsdt = ConsultaBD_DataTableReader(lsCampos)
         If lsdt.Read Then
-            Dim lswhereUpdate As String = "UPDATE " & cTabla_Empresa_Calculado & " SET estado_salon = " & lsPendiente & ""
-            Dim lsCamposWhere As String = "update " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin & " and estado_salon = 1"
+            Dim lswhereUpdate As String = "UPDATE " & cTabla_DutyP & " SET estado_salon = " & lsPendiente & ""
+            Dim lsCamposWhere As String = "update " & cTabla_DutyP & " where id_empleado = " & msCatalog & msLogin
             Dim num As Integer = Update_BD_Local("update_Salones", lswhereUpdate, "", False, lsCamposWhere)
         Else
             Dim num As Integer = GrabacionBD("insert into " & cTabla_DutyP & " (estado_salon,id_empleado) values(" & lsPendiente & "," & msCatalog & msLogin & ")")
@@ -439,9 +439,9 @@ Partial Public Class frmPermisosCaja
         btnPreticket3.BackColor = ObtenercolorFondoBoton
         sender.BackColor = ObtenerColor_Foco
 
-        Dim consql = GrabacionBD("update configuracion set num_modo_permisos_caja = 1")
+        Dim consql = GrabacionBD("update configuracion set num_modo_preticket_caja = 1")
 
-        GrabacionBD("update configuracion set num_modo_permisos_caja = " & sender.Tag & "")
+        GrabacionBD("update configuracion set num_modo_preticket_caja = " & sender.Tag & "")
     End Sub
 
     Private Sub BtHelp_Num_Pedido_MouseEnter(sender As Object, e As MouseEventArgs)

@@ -181,6 +181,7 @@ Partial Public Class frmPermisosCaja
             ' File.Create overwrites an existing file, so its contents are lost. Any exception,
             ' such as a bad path or missing rights, returns False instead of being thrown.
             archivo = IO.File.Create(nombre)
+            archivo.Close()
         Catch ex As Exception
             resultado = False
         End Try

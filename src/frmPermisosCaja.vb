@@ -43,7 +43,7 @@ Partial Public Class frmPermisosCaja
                     Try
                         cn.Open()
                     Catch ex As Exception
-
+                        Throw
                     End Try
                 End If
             Catch ex As Exception

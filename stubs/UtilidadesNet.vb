@@ -56,12 +56,12 @@ Namespace UtilidadesNet
         End Function
 
         ''' <summary>
-        ''' Runs the statement in its second argument. The others tell the suite's replication what
-        ''' changed; there is none here.
+        ''' Runs the statement in its second argument, on the rows that the where of its fifth names.
+        ''' The others tell the suite's replication what changed; there is none here.
         ''' </summary>
         Public Function Update_BD_Local(tabla As String, sentencia As String, campos As String, insercion As Boolean, condicion As String,
                                         replicar As Boolean, origen As String, destino As String, clave As String, id As Integer) As Integer
-            Return GrabacionBD(sentencia)
+            Return GrabacionBD(sentencia & Regex.Match(condicion, "\swhere\s.*", RegexOptions.IgnoreCase Or RegexOptions.Singleline).Value)
         End Function
 
         ''' <summary>SQL Server's SELECT TOP n and Getdate() in SQLite's form.</summary>

@@ -8,7 +8,7 @@ Public Class PruebasCaja
 
     <Fact>
     Public Sub Abrir_PideLaClaveTraduceYMuestraLoQueGuardaLaBase()
-        Ejecutar("INSERT INTO pwd_empleados_entrar VALUES (1); INSERT INTO empresa_calculado VALUES (2);
+        Ejecutar("INSERT INTO pwd_empleados_entrar VALUES (1);
                   INSERT INTO onoff_funciones_empresa_calculado VALUES ('BtnVisor', 10, 1, 'Si');
                   INSERT INTO temp_onoff_comensales_calculado VALUES (1);
                   INSERT INTO propiedades_control VALUES ('Num_Pedido_Tactil_Off', 'No', 30);
@@ -25,11 +25,11 @@ Public Class PruebasCaja
         Assert.False(pantalla.btnActivarReservas.Valor)
         Assert.True(pantalla.BtnOnOffComensales.Valor)
         Assert.False(pantalla.BtnOnOffNroPedido.Valor)
-        Assert.True(pantalla.BtnOnOffOrdenarPosicion.Valor)
+        Assert.False(pantalla.BtnOnOffOrdenarPosicion.Valor)
         Assert.Equal("N", Valor("SELECT valor FROM propiedades_control WHERE id_propiedad_control = 'ordenar_secciones' AND id_control = 56"))
-        For Each boton In {pantalla.btnTicket2, pantalla.btnPreticket2, pantalla.btnCocina2, pantalla.btnBarra2}
-            Assert.Equal(Foco, boton.BackColor)
-        Next
+        Ejecutar("DELETE FROM propiedades_control")
+        Assert.True(AbrirCaja().BtnOnOffNroPedido.Valor)
+        Assert.True(AbrirCaja().BtnOnOffNroPedido.Valor)
 
         Assert.Equal("Guardar salones", New frmPermisosCaja(Nothing, "EMP", "root", Clave, "38").btnAceptar.Text)
     End Sub
@@ -44,8 +44,8 @@ Public Class PruebasCaja
 
     <Fact>
     Public Sub Salones_SeGuardanSoloAlConfirmar()
-        Ejecutar("INSERT INTO empresa_calculado VALUES (0)")
         Dim pantalla = AbrirCaja()
+        pantalla.bt_utilizarsalones.Valor = False
         Responder(Pulsar("Cancel"))
         pantalla.btnAceptar.PerformClick()
         Respondido()
@@ -54,14 +54,17 @@ Public Class PruebasCaja
         Responder(Pulsar("OK"))
         pantalla.btnAceptar.PerformClick()
         Respondido()
-        Assert.Equal(10L, Valor("SELECT id_empleado FROM DutyP WHERE estado_salon = 1"))
+        Assert.Equal(0L, Valor("SELECT estado_salon FROM DutyP WHERE id_empleado = 10"))
+        pantalla.Close()
+        pantalla = AbrirCaja()
+        Assert.False(pantalla.bt_utilizarsalones.Valor)
 
-        pantalla.bt_utilizarsalones.Valor = False
+        pantalla.bt_utilizarsalones.Valor = True
         Responder(Pulsar("OK"))
         pantalla.btnAceptar.PerformClick()
         Respondido()
         Assert.Equal(1L, Valor("SELECT COUNT(*) FROM DutyP"))
-        Assert.Equal(0L, Valor("SELECT estado_salon FROM empresa_calculado"))
+        Assert.Equal(1L, Valor("SELECT estado_salon FROM DutyP WHERE id_empleado = 10"))
     End Sub
 
     <Fact>
@@ -85,7 +88,11 @@ Public Class PruebasCaja
         pantalla.btnPreticket2.PerformClick()
         Assert.Equal(Foco, pantalla.btnPreticket2.BackColor)
         Assert.NotEqual(Foco, pantalla.btnPreticket1.BackColor)
-        Assert.Equal(2L, Valor("SELECT num_modo_permisos_caja FROM caja.configuracion"))
+        Assert.Equal(2L, Valor("SELECT num_modo_preticket_caja FROM caja.configuracion"))
+        pantalla.Close()
+        pantalla = AbrirCaja()
+        Assert.Equal(Foco, pantalla.btnTicket3.BackColor)
+        Assert.Equal(Foco, pantalla.btnPreticket2.BackColor)
     End Sub
 
     <Fact>
@@ -172,7 +179,7 @@ Public Class PruebasCaja
         Assert.True(pantalla.tieneCorreo())
         Dim archivo = Path.Combine(Path.GetTempPath(), "crearArchivo-caja")
         Assert.True(pantalla.crearArchivo(archivo))
-        Assert.True(File.Exists(archivo))
+        File.Open(archivo, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         pantalla.CambiarEnlace()
         Assert.Throws(Of NotImplementedException)(Sub() pantalla.AbroConexionInformes())
         Assert.Throws(Of NotImplementedException)(Sub() pantalla.ObtenerDisco_Procesador("", ""))
