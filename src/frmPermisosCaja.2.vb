@@ -98,9 +98,9 @@ Partial Public Class frmPermisosCaja
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
         Dim numCoMo As Integer = 1
-        dt = ConsultaBD_DataTableReader("select * from " & cTabla_Empresa_Calculado)
+        dt = ConsultaBD_DataTableReader("select num_modo_cocina_caja from configuracion")
         If dt.Read() = True Then
-            numCoMo = IIf(IsDBNull(dt("estado_salon")) = True, 1, dt("estado_salon"))
+            numCoMo = IIf(IsDBNull(dt("num_modo_cocina_caja")) = True, 1, dt("num_modo_cocina_caja"))
         End If
         dt.Close()
 
@@ -118,9 +118,9 @@ Partial Public Class frmPermisosCaja
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
         Dim numBaMo As Integer = 1
-        dt = ConsultaBD_DataTableReader("select * from " & cTabla_Empresa_Calculado)
+        dt = ConsultaBD_DataTableReader("select num_modo_barra_caja from configuracion")
         If dt.Read() = True Then
-            numBaMo = IIf(IsDBNull(dt("estado_salon")) = True, 1, dt("estado_salon"))
+            numBaMo = IIf(IsDBNull(dt("num_modo_barra_caja")) = True, 1, dt("num_modo_barra_caja"))
         End If
         dt.Close()
 

@@ -89,10 +89,14 @@ Public Class PruebasCaja
         Assert.Equal(Foco, pantalla.btnPreticket2.BackColor)
         Assert.NotEqual(Foco, pantalla.btnPreticket1.BackColor)
         Assert.Equal(2L, Valor("SELECT num_modo_preticket_caja FROM caja.configuracion"))
+        Ejecutar("UPDATE caja.configuracion SET num_modo_cocina_caja = 3, num_modo_barra_caja = 2")
         pantalla.Close()
         pantalla = AbrirCaja()
         Assert.Equal(Foco, pantalla.btnTicket3.BackColor)
         Assert.Equal(Foco, pantalla.btnPreticket2.BackColor)
+        Assert.Equal(Foco, pantalla.btnCocina3.BackColor)
+        Assert.Equal(Foco, pantalla.btnBarra2.BackColor)
+        Assert.NotEqual(Foco, pantalla.btnBarra1.BackColor)
     End Sub
 
     <Fact>
