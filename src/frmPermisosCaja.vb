@@ -68,16 +68,19 @@ Partial Public Class frmPermisosCaja
         Dim cadenaConexion = "Provider=Microsoft.Jet.OLEDB.4.0;Persist Security Info=False;Data Source=" + Application.StartupPath + "\CAJA.mdb"
         Dim conexion As New OleDbConnection(cadenaConexion)
         conexion.Open()
-        Dim conexionSQL As New UtilidadesNet.ConexionNet(conexion)
-        Dim dtreader As DataTableReader
-        dtreader = conexionSQL.ConsultaBD_DataTableReader("SELECT * FROM PERMISOSCAJA WHERE DISCO=TRUE")
-        ' Only the first row with DISCO true is read; with no such row both outputs stay empty
-        ' strings.
-        If dtreader.Read() Then
-            disco = CStr(dtreader("DISCO"))
-            procesador = CStr(dtreader("PROCESADOR"))
-        End If
-        conexion.Close()
+        Try
+            Dim conexionSQL As New UtilidadesNet.ConexionNet(conexion)
+            Dim dtreader As DataTableReader
+            dtreader = conexionSQL.ConsultaBD_DataTableReader("SELECT * FROM PERMISOSCAJA WHERE DISCO=TRUE")
+            ' Only the first row with DISCO true is read; with no such row both outputs stay empty
+            ' strings.
+            If dtreader.Read() Then
+                disco = CStr(dtreader("DISCO"))
+                procesador = CStr(dtreader("PROCESADOR"))
+            End If
+        Finally
+            conexion.Close()
+        End Try
     End Sub
 
     <System.Diagnostics.DebuggerNonUserCode()>
