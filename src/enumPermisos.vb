@@ -1,7 +1,7 @@
 ''' <summary>
-''' The statements and help texts of the options in FrmPermisosAdministracion.5.vb. A switch's own
-''' statement flips its Parametros_Configuracion row, since its handler runs it whether the switch
-''' goes on or off; the others set their row to what their name says.
+''' The statements and help texts of the options in frmPermisosAdministracion.PreciosYCocina.vb. A
+''' switch's own statement flips its Parametros_Configuracion row, since its handler runs it whether
+''' the switch goes on or off; the others set their row to what their name says.
 ''' </summary>
 Public Class enumPermisos
     Public Const CierreCiegoParcial As String = "UPDATE Parametros_Configuracion SET Valor = NOT Valor WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'"
