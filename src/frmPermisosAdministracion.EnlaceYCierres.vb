@@ -7,11 +7,6 @@ Partial Public Class frmPermisosAdministracion
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' The click handlers write through conexion, which Load builds; oCnn names the same connection.
-    ''' </summary>
-    Dim oCnn As UtilidadesNet.ConexionNet
-
-    ''' <summary>
     ''' Only the first file found in this chain is handled, checked from ProgramaInterfaces.exe up
     ''' through L5_4_10, so a folder holding several versions only ever changes the earliest one.
     ''' Each call alternates: with no a2 copy one is made, with an a2 copy it is restored.

@@ -8,7 +8,6 @@ Partial Public Class frmPermisosAdministracion
     Private strDir As String
     Private strPtoVenta As String
     Private strPwdDirector As String
-    Private objCnjCnx As UtilidadesNet.ConexionNet
 
     Private Sub btnActivarReservas_Modificacion()
         Dim secuencia As Integer

@@ -7,13 +7,6 @@ Imports PermisosUsuarios.PermisosUsuarios
 Partial Public Class frmPermisosAdministracion
     Inherits System.Windows.Forms.Form
 
-    Dim ObtencionColores As ColorearNet
-    ''' <summary>
-    ''' The click handlers write through conexion, which Load builds; objConn names the same
-    ''' connection. Each returned Integer is only kept in a local.
-    ''' </summary>
-    Dim objConn As ConexionNet
-
     Friend WithEvents txtHelp As TextBox
 
 #Region "Fichar en botones"

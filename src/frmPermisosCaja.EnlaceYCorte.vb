@@ -4,7 +4,6 @@ Imports UtilidadesNet
 Partial Public Class frmPermisosCaja
     Inherits System.Windows.Forms.Form
 
-    Dim conexion As ConexionNet
     Friend WithEvents BtnCortePrograma As btnOnOff
 
     ''' <summary>

@@ -5,7 +5,6 @@ Partial Public Class frmPermisosCaja
     Inherits System.Windows.Forms.Form
     Dim cn As OleDbConnection
     Dim conInformes As OleDbConnection
-    Dim nombreUsuario As String
     Dim traduccion As UtilidadesNet.IdiomasNet
 
     Private Sub TraducirFormulario()
