@@ -33,12 +33,12 @@ Partial Public Class frmPermisosCaja
     Friend WithEvents CambioPwdDireccion As Button
     Friend WithEvents btnMeterArticulos As Button
 
-    ''' <summary>What the caller hands in: the cash-register database, the company, the user, the machine and the point of sale.</summary>
-    Public Sub New(MiConexion As OleDbConnection, strEmpresa As String, strUsuario As String, strNombreMaquina As String, peticion As String)
+    ''' <summary>What the caller hands in: the cash-register database, the company, the user, the director's password and the point of sale.</summary>
+    Public Sub New(MiConexion As OleDbConnection, strEmpresa As String, strUsuario As String, strPwdDirector As String, peticion As String)
         Me.MiConexion = MiConexion
         Me.strEmpresa = strEmpresa
         Me.strUsuario = strUsuario
-        Me.strNombreMaquina = strNombreMaquina
+        Me.strPwdDirector = strPwdDirector
         Me.peticion = peticion
         conexionBD = New UtilidadesNet.ConexionNet(MiConexion)
         PermisoCaja = Me

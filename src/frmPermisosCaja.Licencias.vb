@@ -17,7 +17,7 @@ Partial Public Class frmPermisosCaja
 
     Dim strEmpresa As String
     Dim strUsuario As String
-    Dim strNombreMaquina As String
+    Dim strPwdDirector As String
 
     Dim peticion As String
 
@@ -112,14 +112,13 @@ Partial Public Class frmPermisosCaja
 
     Private Sub frmPermisosCaja_Load(sender As Object, e As EventArgs)
 
-        Dim f2 As New frmPwdDirector(MiConexion, strEmpresa, strUsuario, strNombreMaquina, Location, Size)
-        Dim result2 As DialogResult
-        result2 = f2.ShowDialog()
+        Dim frmPwd As New frmPwdDirector(MiConexion, strEmpresa, strUsuario, strPwdDirector, Location, Size)
+        Dim dgResult As DialogResult = frmPwd.ShowDialog()
 
 
         ' Only Cancel closes the screen. Any other result from the director password dialog
         ' unlocks the options panel and the help box.
-        If result2 = Windows.Forms.DialogResult.Cancel Then
+        If dgResult = Windows.Forms.DialogResult.Cancel Then
             Me.Close()
         Else
             Panel2.Visible = True

@@ -9,8 +9,6 @@ Partial Public Class frmPermisosCaja
 
 
     Public Sub CargarDatosPermisosEmpleados()
-        Dim WHERE As String = "select num_modo_permisos_caja from configuracion"
-
         '/////////////////////////////////////////////////CARGA DEL SWITCH DE ESTADO DE SALONES
         Dim dt As DataTableReader = ConsultaBD_DataTableReader("select * from " & cTabla_DutyP & " " & cTabla_Empresa_Calculado & " where id_empleado = " & msCatalog & msLogin)
 
@@ -58,7 +56,7 @@ Partial Public Class frmPermisosCaja
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
         Dim num_modo_permisos_caja As Integer = 1
-        dt = ConsultaBD_DataTableReader(WHERE)
+        dt = ConsultaBD_DataTableReader("select num_modo_permisos_caja from configuracion")
         If dt.Read() = True Then
             num_modo_permisos_caja = IIf(IsDBNull(dt("num_modo_permisos_caja")) = True, 1, dt("num_modo_permisos_caja"))
         End If
@@ -77,14 +75,14 @@ Partial Public Class frmPermisosCaja
 
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
-        Dim numTiMo As Integer = 1
+        Dim num_modo_preticket_caja As Integer = 1
         dt = ConsultaBD_DataTableReader("select num_modo_preticket_caja from configuracion")
         If dt.Read() = True Then
-            numTiMo = IIf(IsDBNull(dt("num_modo_preticket_caja")) = True, 1, dt("num_modo_preticket_caja"))
+            num_modo_preticket_caja = IIf(IsDBNull(dt("num_modo_preticket_caja")) = True, 1, dt("num_modo_preticket_caja"))
         End If
         dt.Close()
 
-        Select Case numTiMo
+        Select Case num_modo_preticket_caja
             Case 1
                 btnPreticket1.BackColor = ObtenerColor_Foco
             Case 2
@@ -97,14 +95,14 @@ Partial Public Class frmPermisosCaja
 
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
-        Dim numCoMo As Integer = 1
+        Dim num_modo_cocina_caja As Integer = 1
         dt = ConsultaBD_DataTableReader("select num_modo_cocina_caja from configuracion")
         If dt.Read() = True Then
-            numCoMo = IIf(IsDBNull(dt("num_modo_cocina_caja")) = True, 1, dt("num_modo_cocina_caja"))
+            num_modo_cocina_caja = IIf(IsDBNull(dt("num_modo_cocina_caja")) = True, 1, dt("num_modo_cocina_caja"))
         End If
         dt.Close()
 
-        Select Case numCoMo
+        Select Case num_modo_cocina_caja
             Case 1
                 btnCocina1.BackColor = ObtenerColor_Foco
             Case 2
@@ -117,14 +115,14 @@ Partial Public Class frmPermisosCaja
 
 
         '/////////////////////////////////////////////////Selección de qué ticket se imprime (lo marcamos con colores los botones que lo utilicemos)
-        Dim numBaMo As Integer = 1
+        Dim num_modo_barra_caja As Integer = 1
         dt = ConsultaBD_DataTableReader("select num_modo_barra_caja from configuracion")
         If dt.Read() = True Then
-            numBaMo = IIf(IsDBNull(dt("num_modo_barra_caja")) = True, 1, dt("num_modo_barra_caja"))
+            num_modo_barra_caja = IIf(IsDBNull(dt("num_modo_barra_caja")) = True, 1, dt("num_modo_barra_caja"))
         End If
         dt.Close()
 
-        Select Case numBaMo
+        Select Case num_modo_barra_caja
             Case 1
                 btnBarra1.BackColor = ObtenerColor_Foco
             Case 2
