@@ -72,14 +72,12 @@ Partial Public Class frmPermisosAdministracion
 
             Dim dis As String
             dis = "La aplicación no funcionará en los equipos que se encuentran Off Line..."
-            ' Style 64 shows the information icon with only an OK button.
-            Dim result As MsgBoxResult = MsgBox(dis, 64 + 0, "Mensaje de Aviso")
+            MsgBox(dis, MsgBoxStyle.Information, "Mensaje de Aviso")
 
         Else
             Dim mensaje As String
             mensaje = "Si va a activar el visor de datos, se dará de baja ambas licencias, " & strRuta & " y GestorDocumental" & vbCrLf & vbCrLf & vbCrLf & "Desea continuar?  (Sí o No )"
-            ' Style 4 gives Yes and No buttons.
-            Dim result As MsgBoxResult = MsgBox(mensaje, 4, "Alerta")
+            Dim result As MsgBoxResult = MsgBox(mensaje, MsgBoxStyle.YesNo, "Alerta")
 
             If result = MsgBoxResult.Yes Then
                 Dim secuencia As Integer
