@@ -39,14 +39,10 @@ Partial Public Class frmPermisosCaja
                 If Archivo.Length > 0 Then
                     Dim StrConnection As String = "Provider=Microsoft.Jet.OLEDB.4.0;Persist Security Info=False;Data Source=" + Archivo
                     cn = New OleDbConnection(StrConnection)
-                    Try
-                        cn.Open()
-                    Catch ex As Exception
-                        Throw
-                    End Try
+                    cn.Open()
                 End If
             Catch ex As Exception
-                Dim result As DialogResult = MessageBox.Show("No se puede leer la Base de datos de Productos: " + ex.Message)
+                MessageBox.Show("No se puede leer la Base de datos de Productos: " + ex.Message)
             End Try
         Else
         End If
