@@ -68,7 +68,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_4.exe", AppWinStyle.MinimizedFocus)
 
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_5a2.exe") Then         '' si existe el archivo entonces 
@@ -83,7 +83,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_5.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_6a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
@@ -97,7 +97,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_6.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_7a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
@@ -111,7 +111,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_7.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_8a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
@@ -125,7 +125,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_8.exe", AppWinStyle.MinimizedFocus)
         ElseIf IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_9.exe") Then                          '' si existe el archivo entonces 
             If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_9a2.exe") Then         '' si existe el archivo entonces 
                 If IO.File.Exists(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe") Then                          '' si existe el archivo entonces 
@@ -153,7 +153,7 @@ Partial Public Class frmPermisosAdministracion
                 IO.File.Delete(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
                 IO.File.Copy(Application.StartupPath & "\ProgramaInterfaces_L5_4_2.exe", Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe")
             End If
-            Dim VarShell As Integer = Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe", AppWinStyle.MinimizedFocus)
+            Shell(Application.StartupPath & "\ProgramaInterfaces_L5_4_10.exe", AppWinStyle.MinimizedFocus)
         End If
 
     End Sub
@@ -194,11 +194,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub BtnCortePrograma_Click()
         If BtnCortePrograma.Valor = False Then
-            Dim miResultado1 As Integer = conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
+            conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
             ReactivarCorte()
         Else
-            Dim miResultado2 As Integer = conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
-            Dim miResultado3 As Integer = conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
+            conexion.GrabacionBD("Delete from Configuracion where claveConfiguracion=42000")
+            conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
             SacarCorte()
         End If
     End Sub
@@ -210,9 +210,9 @@ Partial Public Class frmPermisosAdministracion
     Private Sub SacarCorte()
         Dim R As System.Data.DataTableReader = conexion.ConsultaBD_DataTableReader("Select * from Configuracion where claveConfiguracion=42000")
         If R.Read Then
-            Dim miresultado2 As Integer = conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
+            conexion.GrabacionBD("INSERT INTO Configuracion VALUES (42000)")
         Else
-            Dim resultado As MsgBoxResult = MsgBox(42156, MsgBoxStyle.Information, 42230)
+            MsgBox(42156, MsgBoxStyle.Information, 42230)
             BtnCortePrograma.Valor = False
         End If
         R.Close()
@@ -221,7 +221,7 @@ Partial Public Class frmPermisosAdministracion
     ''' Removes every TblInformes row with this concept, with no date or other filter.
     ''' </summary>
     Private Sub ReactivarCorte()
-        Dim miresultado2 As Integer = conexion.GrabacionBD("Delete from TblInformes where Concepto='Cierre programado'")
+        conexion.GrabacionBD("Delete from TblInformes where Concepto='Cierre programado'")
     End Sub
 
     Private Sub btnNotiferia_MouseEnter(sender As Object, e As MouseEventArgs)

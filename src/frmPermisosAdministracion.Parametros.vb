@@ -198,7 +198,7 @@ Partial Public Class frmPermisosAdministracion
         If tieneCorreo() = False Then
             'Tiene que configurar su email
             Dim form As New ServicioCorreos.FrmAltaServicio(usuario, PwdPermisoCodigo, M_Licencia, gPc, gUsuario_Logeado)
-            Dim res As DialogResult = form.ShowDialog
+            form.ShowDialog()
         End If
 
     End Sub
@@ -386,8 +386,8 @@ Partial Public Class frmPermisosAdministracion
         lblMinutos.Text = TrackBarMinutos.Value * 20
 
         If btnPedirEmpleadoInactividad.Valor = True Then
-            Dim resul1 As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = " & 1 & " WHERE Parametro ='" & "Pedir_Jornada_Inactividad" & "' ")
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = " & lblMinutos.Text & " WHERE Parametro ='" & "Tiempo_Inactividad" & "' ")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro ='Pedir_Jornada_Inactividad' ")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = " & lblMinutos.Text & " WHERE Parametro ='Tiempo_Inactividad' ")
         End If
 
     End Sub
@@ -402,12 +402,12 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnActivarPTelefonico_ValorCambiado()
         If btnActivarPTelefonico.Valor = False Then
-            Dim respuesta As MsgBoxResult = MsgBox(Configuracion.Idioma.Traduccion_Idioma(20939))
+            MsgBox(Configuracion.Idioma.Traduccion_Idioma(20939))
 
-            Dim RESUL = dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
 
         Else
-            Dim RESUL = dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SEt Valor= 0 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
 
             dm.GrabacionBD("UPDATE parametros_Configuracion SET valor= 1 where codigoEmpresa='" & gPc & gUsuario_Logeado & "'")
         End If

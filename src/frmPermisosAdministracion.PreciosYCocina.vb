@@ -13,14 +13,14 @@ Partial Public Class frmPermisosAdministracion
     Private Sub btnCierreCiegoParcial_Click()
         If btnCierreCiegoParcial.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
+            conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
         Else
             ' In this branch partial blind closing also writes vuelve_a_seleccion, switches
             ' btnCierrecaja off and writes CierreAperturaSesiones.
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
-            Dim resultado_vuelve_a_selecccion As Integer = conexion.GrabacionBD(enumPermisos.vuelve_a_seleccion.ToString())
+            conexion.GrabacionBD(enumPermisos.CierreCiegoParcial.ToString())
+            conexion.GrabacionBD(enumPermisos.vuelve_a_seleccion.ToString())
             btnCierrecaja.Valor = False
-            Dim desactivarSesionApertura As Integer = conexion.GrabacionBD(enumPermisos.CierreAperturaSesiones.ToString())
+            conexion.GrabacionBD(enumPermisos.CierreAperturaSesiones.ToString())
         End If
     End Sub
 
@@ -31,33 +31,33 @@ Partial Public Class frmPermisosAdministracion
     Private Sub btnPrecioSalon_Click()
         If btnPrecioSalon.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
         Else
             ' The price sources are kept exclusive. Here the terminal and sale-type options are
             ' cleared both on screen and in the database.
-            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
-            Dim resultado_precioTerminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
             btnPrecioterminal.Valor = False
 
-            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
             btnPrecioTipoVenta.Valor = False
-            Dim resultado_botonPrecio2 As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         End If
     End Sub
 
     Private Sub btnPrecioterminal_Click()
         If btnPrecioterminal.Valor = False Then
             'GRABAMOS EN LA BD EL CAMBIO
-            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
         Else
             ' Same exclusivity for the terminal price. The dining-room and sale-type options are
             ' cleared and saved.
-            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
-            Dim resultado_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon_restaurante.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_salon_restaurante.ToString())
             btnPrecioSalon.Valor = False
-            Dim resultado_precioSalon2 As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
             btnPrecioTipoVenta.Valor = False
-            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         End If
     End Sub
 
@@ -71,11 +71,11 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnPedirClavePrecio_Click()
         If btnPedirClavePrecio.Valor = False Then
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
+            conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
         Else
             ' Besides the flag itself, this branch also writes clavePrecio.
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
-            Dim resultado_precio As Integer = conexion.GrabacionBD(enumPermisos.clavePrecio.ToString())
+            conexion.GrabacionBD(enumPermisos.pedir_clave_precio.ToString())
+            conexion.GrabacionBD(enumPermisos.clavePrecio.ToString())
         End If
     End Sub
 
@@ -85,11 +85,11 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnEmpleadosEnviarCocina_Click()
         If btnEmpleadosEnviarCocina.Valor = False Then
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
+            conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
         Else
             ' This branch also writes the EmpleadosRestEnviarCocina setting.
-            Dim resultado As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
-            Dim resultadoRest As Integer = conexion.GrabacionBD(enumPermisos.EmpleadosRestEnviarCocina.ToString())
+            conexion.GrabacionBD(enumPermisos.EmpleadosEnviarCocina.ToString())
+            conexion.GrabacionBD(enumPermisos.EmpleadosRestEnviarCocina.ToString())
         End If
     End Sub
 
@@ -111,10 +111,10 @@ Partial Public Class frmPermisosAdministracion
         sender.BackColor = objColorear.ObtenerColor_Foco
 
         'GRABAMOS EN LA BD EL CAMBIO
-        Dim resultado_mostradoCocina As Integer = conexion.GrabacionBD(enumPermisos.display_cocina_limite.ToString())
+        conexion.GrabacionBD(enumPermisos.display_cocina_limite.ToString())
         ' The clicked button's Text goes between valor_cocina and valor_cocina_fin. A button
         ' reading 2 sends valor_cocina, then "2", then valor_cocina_fin, as one string.
-        Dim resultado_valor_cocina As Integer = conexion.GrabacionBD(enumPermisos.valor_cocina.ToString() & sender.Text & enumPermisos.valor_cocina_fin.ToString())
+        conexion.GrabacionBD(enumPermisos.valor_cocina.ToString() & sender.Text & enumPermisos.valor_cocina_fin.ToString())
     End Sub
 
     Private Sub btnCocina1_MouseMove(sender As Object, e As MouseEventArgs) Handles btnCocina2.MouseMove, btnCocina1.MouseMove, Label13.MouseMove
@@ -123,27 +123,27 @@ Partial Public Class frmPermisosAdministracion
 
     Private Sub btnDespuesImprimir_Click()
         If btnDespuesImprimir.Valor = False Then
-            Dim resultado5 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
+            conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
         Else
             ' This branch also writes Despues_Tienda next to Despues_Imprimir.
-            Dim resultado6 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
-            Dim resultado7 As Integer = conexion.GrabacionBD(enumPermisos.Despues_Tienda.ToString())
+            conexion.GrabacionBD(enumPermisos.Despues_Imprimir.ToString())
+            conexion.GrabacionBD(enumPermisos.Despues_Tienda.ToString())
         End If
 
     End Sub
 
     Private Sub btnPrecioTipoVenta_Click()
         If btnPrecioTipoVenta.Valor = False Then
-            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
         Else
             ' The sale-type price also writes PrecioAntesDeCobrar and clears the dining-room and
             ' terminal options.
-            Dim resultado1_precioSalon As Integer = conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_salon.ToString())
             btnPrecioSalon.Valor = False
-            Dim resultado_botonPrecio As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
-            Dim resultado_botonPrecio2 As Integer = conexion.GrabacionBD(enumPermisos.PrecioAntesDeCobrar.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal_tipo_venta.ToString())
+            conexion.GrabacionBD(enumPermisos.PrecioAntesDeCobrar.ToString())
             btnPrecioterminal.Valor = False
-            Dim resultado_precioterminal As Integer = conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
+            conexion.GrabacionBD(enumPermisos.precio_terminal.ToString())
         End If
     End Sub
 

@@ -201,15 +201,15 @@ Partial Public Class frmPermisosCaja
 
         If BtnCortePrograma.Valor = False Then
 
-            Dim actualizar As Integer = conexionBD.GrabacionBD("")
+            conexionBD.GrabacionBD("")
             Call IniciarSalidaCorreoString()
 
         Else
 
             ' Both writes happen before IniciarCorreoString looks for a message. If it finds none
             ' and turns the toggle back off, these writes are left in place.
-            Dim noactualizar As Integer = conexionBD.GrabacionBD("")
-            Dim hacerExcepto As Integer = conexionBD.GrabacionBD("")
+            conexionBD.GrabacionBD("")
+            conexionBD.GrabacionBD("")
             Call IniciarCorreoString()
         End If
     End Sub
@@ -224,9 +224,9 @@ Partial Public Class frmPermisosCaja
 
         ' Read advances to the first row. Only that one row is read before the write below.
         If infoMsgString.Read = True Then
-            Dim seteoMSG As Integer = conexionBD.GrabacionBD("")
+            conexionBD.GrabacionBD("")
         Else
-            Dim result As MsgBoxResult = MsgBox("", MsgBoxStyle.Information, "")
+            MsgBox("", MsgBoxStyle.Information, "")
             BtnCortePrograma.Valor = False
         End If
         ' Closes the reader on both the found and not-found paths.
@@ -238,7 +238,7 @@ Partial Public Class frmPermisosCaja
     ''' off.
     ''' </summary>
     Private Sub IniciarSalidaCorreoString()
-        Dim clearmsg As Integer = conexionBD.GrabacionBD("")
+        conexionBD.GrabacionBD("")
     End Sub
 
     Private Sub btnON_MouseEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

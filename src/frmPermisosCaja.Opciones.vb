@@ -427,8 +427,8 @@ Partial Public Class frmPermisosCaja
         btnTicket2.BackColor = ObtenercolorFondoBoton
         btnTicket3.BackColor = ObtenercolorFondoBoton
         sender.BackColor = ObtenerColor_Foco
-        Dim consql = GrabacionBD("update configuracion set num_modo_permisos_caja = 1")
-        Dim num As Integer = GrabacionBD("update configuracion set num_modo_permisos_caja = " & sender.Tag & "")
+        GrabacionBD("update configuracion set num_modo_permisos_caja = 1")
+        GrabacionBD("update configuracion set num_modo_permisos_caja = " & sender.Tag)
     End Sub
 
     Private Sub btnPreticket1_Click(sender As Object, e As EventArgs)
@@ -437,9 +437,9 @@ Partial Public Class frmPermisosCaja
         btnPreticket3.BackColor = ObtenercolorFondoBoton
         sender.BackColor = ObtenerColor_Foco
 
-        Dim consql = GrabacionBD("update configuracion set num_modo_preticket_caja = 1")
+        GrabacionBD("update configuracion set num_modo_preticket_caja = 1")
 
-        GrabacionBD("update configuracion set num_modo_preticket_caja = " & sender.Tag & "")
+        GrabacionBD("update configuracion set num_modo_preticket_caja = " & sender.Tag)
     End Sub
 
     Private Sub BtHelp_Num_Pedido_MouseEnter(sender As Object, e As MouseEventArgs)
