@@ -55,11 +55,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub bt_pedirempleado_ValorCambiado()
         If bt_pedirempleado.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Empleado_Entrar_Salir' ")
+            dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Empleado_Entrar_Salir' ")
         Else
-            Dim resul As Integer = dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro ='Pedir_Empleado_Entrar_Salir' ")
+            dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro ='Pedir_Empleado_Entrar_Salir' ")
             dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' ")
-            Dim resul2 As Integer = dm.GrabacionBD(" UPDATE Pwd_UsuarioEntrarSalir SET Entrar = 0 ")
+            dm.GrabacionBD(" UPDATE Pwd_UsuarioEntrarSalir SET Entrar = 0 ")
             bt_pedircontrasena.Valor = False
         End If
 
@@ -74,11 +74,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub bt_pedircontrasena_ValorCambiado()
         If bt_pedircontrasena.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' ")
+            dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' ")
         Else
-            Dim resul As Integer = dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' ")
+            dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' ")
             dm.GrabacionBD(" UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro ='Pedir_Empleado_Entrar_Salir' ")
-            Dim resul2 As Integer = dm.GrabacionBD(" UPDATE Pwd_UsuarioEntrarSalir SET Entrar = 0 ")
+            dm.GrabacionBD(" UPDATE Pwd_UsuarioEntrarSalir SET Entrar = 0 ")
             bt_pedirempleado.Valor = False
         End If
     End Sub
@@ -88,7 +88,7 @@ Partial Public Class frmPermisosAdministracion
         Dim cad_id As String = "UPDATE Parametros_Configuracion SET Valor = " & btnPedirPwdEntrar.Valor & " WHERE Parametro ='Pedir_Contraseña_Entrar_Salir' "
 
 
-        Dim resul As Integer = dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
+        dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
 
     End Sub
 
@@ -97,7 +97,7 @@ Partial Public Class frmPermisosAdministracion
         Dim cad_id As String = "UPDATE Parametros_Configuracion SET Valor = " & btnActivarPwdCajetin.Valor & " WHERE Parametro ='Pedir_Contraseña_Venta' "
 
 
-        Dim resul As Integer = dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
+        dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
 
     End Sub
 
@@ -116,7 +116,7 @@ Partial Public Class frmPermisosAdministracion
         Dim cad_id As String = "UPDATE Parametros_Configuracion SET Valor = " & valor & " WHERE Parametro ='Pedir_Contraseña_Permiso_Gerencia' "
 
 
-        Dim resul As Integer = dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
+        dm.Update_BD_Local("Parametros_Configuracion", cad_id, "", False, "", False, "", "", "", -1)
     End Sub
 
 
@@ -150,15 +150,15 @@ Partial Public Class frmPermisosAdministracion
         If btnPedirEmpleadoCaja.Valor = True Then
             Dim cad_empcaja As String = ""
             Dim cad_where As String = "" & gPc & gUsuario_Logeado & "' "
-            Dim resul1 As Integer = dm.Update_BD_Local("Cajetin_Cabeceras", cad_empcaja, "", False, cad_where, False, "", "", "", -1)
+            dm.Update_BD_Local("Cajetin_Cabeceras", cad_empcaja, "", False, cad_where, False, "", "", "", -1)
 
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Empleado_Caja_Cambio_PVP'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Empleado_Caja_Cambio_PVP'")
             dm.GrabacionBD("")
         Else
             Dim cad_empcaja As String = ""
             Dim cad_where As String = "" & gPc & gUsuario_Logeado & "' "
-            Dim resul1 As Integer = dm.Update_BD_Local("Cajetin_Cabeceras", cad_empcaja, "", False, cad_where, False, "", "", "", -1)
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Empleado_Caja_Cambio_PVP'")
+            dm.Update_BD_Local("Cajetin_Cabeceras", cad_empcaja, "", False, cad_where, False, "", "", "", -1)
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Empleado_Caja_Cambio_PVP'")
         End If
 
 
@@ -173,9 +173,9 @@ Partial Public Class frmPermisosAdministracion
         If btnCierrecaja.Valor = False Then
             dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja'")
         Else
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Cierre_Caja'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Cierre_Caja'")
 
-            Dim resul2 As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'")
             btnCierreCiegoParcial.Valor = False
 
             dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Contraseña_Permiso_Gerencia'")
@@ -190,11 +190,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub btnEmailcierre_ValorCambiado()
         If btnEmailcierre.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Email_Cierre_Automatico'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Email_Cierre_Automatico'")
             Return
         End If
         dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Email_Cierre_Automatico'")
-        Dim r As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'")
+        dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'")
         If tieneCorreo() = False Then
             'Tiene que configurar su email
             Dim form As New ServicioCorreos.FrmAltaServicio(usuario, PwdPermisoCodigo, M_Licencia, gPc, gUsuario_Logeado)
@@ -222,11 +222,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub btnConfirmacionReserva_ValorCambiado()
         If btnConfirmacionReserva.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Pwd_Confirmar_Reserva'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Pwd_Confirmar_Reserva'")
             Return
         End If
         dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Cierre_Caja_Parcial_Ciego'")
-        Dim resul2 As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Pwd_Confirmar_Reserva'")
+        dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Pwd_Confirmar_Reserva'")
 
 
     End Sub
@@ -262,7 +262,7 @@ Partial Public Class frmPermisosAdministracion
         sender.BackColor = objColorear.ObtenerColor_Foco
 
         dm.GrabacionBD("UPDATE Tickets set Habitual=0 ")
-        Dim resul As Integer = dm.GrabacionBD("UPDATE Tickets set Habitual= " & sender.Text & " ")
+        dm.GrabacionBD("UPDATE Tickets set Habitual= " & sender.Text & " ")
     End Sub
 
     ''' <summary>
@@ -339,11 +339,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub btnActivarPropina_ValorCambiado()
         If btnActivarPropina.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Activar_Propinas'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Activar_Propinas'")
             Return
         End If
         dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Activar_Propinas'")
-        Dim resul2 As Integer = dm.GrabacionBD("")
+        dm.GrabacionBD("")
 
     End Sub
 
@@ -364,11 +364,11 @@ Partial Public Class frmPermisosAdministracion
     ''' </summary>
     Private Sub btnPedirEmpleadoInactividad_ValorCambiado()
         If btnPedirEmpleadoInactividad.Valor = False Then
-            Dim resul As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Jornada_Inactividad'")
+            dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 0 WHERE Parametro = 'Pedir_Jornada_Inactividad'")
             Return
         End If
-        Dim resul1 As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Jornada_Inactividad'")
-        Dim resul2 As Integer = dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = " & lblMinutos.Text & " WHERE Parametro = 'Tiempo_Inactividad'")
+        dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = 1 WHERE Parametro = 'Pedir_Jornada_Inactividad'")
+        dm.GrabacionBD("UPDATE Parametros_Configuracion SET Valor = " & lblMinutos.Text & " WHERE Parametro = 'Tiempo_Inactividad'")
 
     End Sub
 

@@ -219,7 +219,7 @@ Partial Public Class frmPermisosCaja
             End If
 
         Else
-            Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_Num_Pedido_Tactil_Off & "','Si',30)")
+            GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_Num_Pedido_Tactil_Off & "','Si',30)")
             ''pongo la propiedad
             BtnOnOffNroPedido.Valor = True
         End If
@@ -279,7 +279,7 @@ Partial Public Class frmPermisosCaja
             End If
 
         Else
-            Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones & "','N',56)")
+            GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones & "','N',56)")
             ''pongo la propiedad
             BtnOnOffOrdenarPosicion.Valor = False
         End If
@@ -301,7 +301,7 @@ Partial Public Class frmPermisosCaja
             End If
 
         Else
-            Dim num As Integer = GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones_nombre & "','N',57)")
+            GrabacionBD("insert into " & cTabla_Propiedades_Control & " (id_propiedad_control,valor,id_control) values('" & mc_ordenar_secciones_nombre & "','N',57)")
             ''pongo la propiedad
             BtnOnOffOrdenarNombre.Valor = False
         End If
@@ -356,9 +356,9 @@ Partial Public Class frmPermisosCaja
         If lsdt.Read Then
             Dim lswhereUpdate As String = "UPDATE " & cTabla_DutyP & " SET estado_salon = " & lsPendiente & ""
             Dim lsCamposWhere As String = "update " & cTabla_DutyP & " where id_empleado = " & msCatalog & msLogin
-            Dim num As Integer = Update_BD_Local("update_Salones", lswhereUpdate, "", False, lsCamposWhere)
+            Update_BD_Local("update_Salones", lswhereUpdate, "", False, lsCamposWhere)
         Else
-            Dim num As Integer = GrabacionBD("insert into " & cTabla_DutyP & " (estado_salon,id_empleado) values(" & lsPendiente & "," & msCatalog & msLogin & ")")
+            GrabacionBD("insert into " & cTabla_DutyP & " (estado_salon,id_empleado) values(" & lsPendiente & "," & msCatalog & msLogin & ")")
         End If
         lsdt.Close()
 
@@ -393,11 +393,11 @@ Partial Public Class frmPermisosCaja
 
         If btnConfirmacionReserva.Valor = False Then
 
-            Dim num As Integer = GrabacionBD("delete from " & cTabla_ConfirmarReserva)
+            GrabacionBD("delete from " & cTabla_ConfirmarReserva)
 
         Else
-            Dim num As Integer = GrabacionBD("delete from " & cTabla_ConfirmarReserva)
-            Dim num2 As Integer = GrabacionBD("insert into " & cTabla_ConfirmarReserva & " (bt_activado) values(1)")
+            GrabacionBD("delete from " & cTabla_ConfirmarReserva)
+            GrabacionBD("insert into " & cTabla_ConfirmarReserva & " (bt_activado) values(1)")
 
         End If
 
