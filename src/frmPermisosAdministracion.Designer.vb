@@ -101,10 +101,10 @@ Partial Public Class frmPermisosAdministracion
         AddHandler btnDireccionpwd.Click, AddressOf btnDireccionpwd_Click
         AddHandler TrackBarMinutos.ValueChanged, AddressOf TrackBarMinutos_ValueChanged
         For Each boton In {btnTicket1, btnTicket2, btnTicket3}
-            AddHandler boton.MouseEnter, AddressOf tabcontext_MouseEnter
+            AddHandler boton.MouseEnter, AddressOf btnTicket_MouseEnter
         Next
         For Each boton In {btnPreticket1, btnPreticket2, btnPreticket3}
-            AddHandler boton.MouseEnter, AddressOf tabpre_MouseEnter
+            AddHandler boton.MouseEnter, AddressOf btnPreticket_MouseEnter
         Next
 
         AddHandler bt_utilizarsalones.ValorCambiado, AddressOf btn_utilizarsalones_ValorCambiado

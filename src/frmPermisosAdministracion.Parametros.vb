@@ -255,7 +255,7 @@ Partial Public Class frmPermisosAdministracion
     ''' resets Habitual to 0, then writes the button's Text as Habitual. Neither statement has a
     ''' WHERE, so every row of Tickets is touched.
     ''' </summary>
-    Private Sub tabcontext_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub btnTicket_MouseEnter(sender As Object, e As EventArgs)
         btnTicket1.BackColor = objColorear.ObtenercolorFondoBoton
         btnTicket2.BackColor = objColorear.ObtenercolorFondoBoton
         btnTicket3.BackColor = objColorear.ObtenercolorFondoBoton
@@ -268,7 +268,7 @@ Partial Public Class frmPermisosAdministracion
     ''' <summary>
     ''' Same pattern as the ticket buttons, applied to PreTickets.
     ''' </summary>
-    Private Sub tabpre_MouseEnter(sender As Object, e As EventArgs)
+    Private Sub btnPreticket_MouseEnter(sender As Object, e As EventArgs)
         btnPreticket1.BackColor = objColorear.ObtenercolorFondoBoton
         btnPreticket2.BackColor = objColorear.ObtenercolorFondoBoton
         btnPreticket3.BackColor = objColorear.ObtenercolorFondoBoton

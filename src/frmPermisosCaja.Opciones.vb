@@ -405,9 +405,9 @@ Partial Public Class frmPermisosCaja
 
     Private Sub btnPwdDirector_Click(sender As Object, e As EventArgs)
 
-        Dim frmTPP As New frmPwdDirector(msHost, msCatalog, msLogin, msPwd, Me.Location, Me.Size)
+        Dim frmPwd As New frmPwdDirector(msHost, msCatalog, msLogin, msPwd, Me.Location, Me.Size)
 
-        Dim loResult As DialogResult = frmTPP.ShowDialog
+        Dim loResult As DialogResult = frmPwd.ShowDialog
 
         If loResult = DialogResult.Cancel Then
 
